@@ -28,7 +28,6 @@ Public Module SignInStub
                     body = Newtonsoft.Json.JsonConvert.SerializeObject(New With {.expires = Now.AddHours(1), .token = Guid.NewGuid().ToString("N")})
                 End If
             Catch
-                context.Response.StatusCode = 400
             End Try
             Dim bytes = Text.Encoding.UTF8.GetBytes(body)
             context.Response.ContentType = "application/json"
