@@ -44,10 +44,10 @@ Class cGenerateToken
     End Function
 
     ''' <summary>
-    ''' Replaces ipToken with a new one when it has expired, using vServerName as the instance id,
+    ''' Replaces ipToken with a new one for instanceID when it has expired,
     ''' then reports whether that token is still in date.
     ''' </summary>
-    Public Shared Function IsValidToken(ByVal vServerName As String, ByVal username As String, ByVal password As String, ByRef ipToken As Token) As Boolean
+    Public Shared Function IsValidToken(ByVal instanceID As String, ByVal username As String, ByVal password As String, ByRef ipToken As Token) As Boolean
         If ipToken.Expiary = #12:00:00 AM# Then
             IsValidToken = False
         End If
@@ -55,7 +55,7 @@ Class cGenerateToken
             IsValidToken = True
         End If
         If IsValidToken = False Then
-            ipToken = GenerateToken(vServerName, username, password)
+            ipToken = GenerateToken(instanceID, username, password)
             If ipToken.Expiary = #12:00:00 AM# Then
                 IsValidToken = False
             End If
