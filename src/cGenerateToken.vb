@@ -5,9 +5,9 @@ Imports Newtonsoft.Json
 Class cGenerateToken
     Structure Token
         <JsonProperty("expires")>
-        Public Expiary As Date
+        Public Expiry As Date
         <JsonProperty("token")>
-        Public Tokin As String
+        Public Token As String
     End Structure
 
     Private Shared Function GenerateToken(ByVal instanceID As String, ByVal username As String, ByVal password As String) As Token
@@ -48,18 +48,18 @@ Class cGenerateToken
     ''' then reports whether that token is still in date.
     ''' </summary>
     Public Shared Function IsValidToken(ByVal instanceID As String, ByVal username As String, ByVal password As String, ByRef ipToken As Token) As Boolean
-        If ipToken.Expiary = #12:00:00 AM# Then
+        If ipToken.Expiry = #12:00:00 AM# Then
             IsValidToken = False
         End If
-        If Date.Parse(CStr(ipToken.Expiary)).CompareTo(Now) > 0 Then
+        If Date.Parse(CStr(ipToken.Expiry)).CompareTo(Now) > 0 Then
             IsValidToken = True
         End If
         If IsValidToken = False Then
             ipToken = GenerateToken(instanceID, username, password)
-            If ipToken.Expiary = #12:00:00 AM# Then
+            If ipToken.Expiry = #12:00:00 AM# Then
                 IsValidToken = False
             End If
-            If Date.Parse(CStr(ipToken.Expiary)).CompareTo(Now) > 0 Then
+            If Date.Parse(CStr(ipToken.Expiry)).CompareTo(Now) > 0 Then
                 IsValidToken = True
             End If
         End If

@@ -10,19 +10,19 @@ Public Class IsValidTokenTests
 
     <Fact>
     Sub ReplacesExpiredTokenThenKeepsIt()
-        Dim token As New cGenerateToken.Token With {.Expiary = Now.AddMinutes(-1), .Tokin = "old"}
+        Dim token As New cGenerateToken.Token With {.Expiry = Now.AddMinutes(-1), .Token = "old"}
         Assert.True(cGenerateToken.IsValidToken("inst1", User, Password, token))
-        Dim issued = token.Tokin
+        Dim issued = token.Token
         Assert.NotEqual("old", issued)
         Assert.True(cGenerateToken.IsValidToken("inst1", User, Password, token))
-        Assert.Equal(issued, token.Tokin)
+        Assert.Equal(issued, token.Token)
     End Sub
 
     <Fact>
     Sub WrongPasswordLeavesEmptyToken()
-        Dim token As New cGenerateToken.Token With {.Expiary = Now.AddMinutes(-1), .Tokin = "old"}
+        Dim token As New cGenerateToken.Token With {.Expiry = Now.AddMinutes(-1), .Token = "old"}
         Assert.False(cGenerateToken.IsValidToken("inst1", User, "wrong", token))
-        Assert.Equal(Date.MinValue, token.Expiary)
-        Assert.Null(token.Tokin)
+        Assert.Equal(Date.MinValue, token.Expiry)
+        Assert.Null(token.Token)
     End Sub
 End Class
