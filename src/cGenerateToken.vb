@@ -48,7 +48,7 @@ Class cGenerateToken
     ''' then reports whether that token is still in date.
     ''' </summary>
     Public Shared Function IsValidToken(ByVal instanceID As String, ByVal username As String, ByVal password As String, ByRef ipToken As Token) As Boolean
-        If ipToken.Expiry = #12:00:00 AM# Then
+        If ipToken.Expiry = Date.MinValue Then
             IsValidToken = False
         End If
         If Date.Parse(CStr(ipToken.Expiry)).CompareTo(Now) > 0 Then
@@ -56,7 +56,7 @@ Class cGenerateToken
         End If
         If IsValidToken = False Then
             ipToken = GenerateToken(instanceID, username, password)
-            If ipToken.Expiry = #12:00:00 AM# Then
+            If ipToken.Expiry = Date.MinValue Then
                 IsValidToken = False
             End If
             If Date.Parse(CStr(ipToken.Expiry)).CompareTo(Now) > 0 Then
