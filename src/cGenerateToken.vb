@@ -51,7 +51,7 @@ Class cGenerateToken
         If ipToken.Expiry = Date.MinValue Then
             IsValidToken = False
         End If
-        If Date.Parse(CStr(ipToken.Expiry)).CompareTo(Now) > 0 Then
+        If ipToken.Expiry.CompareTo(Now) > 0 Then
             IsValidToken = True
         End If
         If IsValidToken = False Then
@@ -59,7 +59,7 @@ Class cGenerateToken
             If ipToken.Expiry = Date.MinValue Then
                 IsValidToken = False
             End If
-            If Date.Parse(CStr(ipToken.Expiry)).CompareTo(Now) > 0 Then
+            If ipToken.Expiry.CompareTo(Now) > 0 Then
                 IsValidToken = True
             End If
         End If
